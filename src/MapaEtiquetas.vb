@@ -263,6 +263,8 @@ Public Class MapaEtiquetas
                     Txt = ""
                 Else
                     Txt = text(I)
+                    ' Overflowing on the last character: that character starts a line of its own.
+                    If word.Width > Max And I = (text.Length - 1) Then RetTexto.Add(Txt)
                 End If
             End If
 
