@@ -85,8 +85,9 @@ Public Class MapaTestes
         Me.PageSettings.Margins.Right = Telerik.Reporting.Drawing.Unit.Mm(D.MargemDir_mm)
         Me.PageSettings.Margins.Top = Telerik.Reporting.Drawing.Unit.Mm(D.MargemSup_mm)
         Me.PageSettings.Margins.Bottom = Telerik.Reporting.Drawing.Unit.Mm(D.MargemInf_mm)
-        ' Printable width is 210 mm less both side margins, e.g. 10 + 10 mm margins give 190 mm.
-        Dim LarguraImpressao_mm = 210 - (D.MargemEsq_mm + D.MargemDir_mm)
+        ' The page is A4 landscape, so printable width is 297 mm less both side margins, e.g.
+        ' 10 + 10 mm margins give 277 mm.
+        Dim LarguraImpressao_mm = 297 - (D.MargemEsq_mm + D.MargemDir_mm)
         Me.Width = Telerik.Reporting.Drawing.Unit.Mm(LarguraImpressao_mm)
         Me.Panel1.Width = Telerik.Reporting.Drawing.Unit.Mm(LarguraImpressao_mm)
     End Sub
@@ -111,8 +112,8 @@ Public Class MapaTestes
             BarCodeItem.Angle = 0R
             BarCodeItem.BarAlign = Telerik.Reporting.Drawing.HorizontalAlign.Center
             BarCodeItem.Encoder = eanEncoder
-            ' X is cell width times column, Y is bar height times row. With 190 mm and 4 columns,
-            ' column 2 starts at 95 mm.
+            ' X is cell width times column, Y is bar height times row. With 277 mm and 4 columns,
+            ' column 2 starts at 138.5 mm.
             BarCodeItem.Location = New Telerik.Reporting.Drawing.PointU(Telerik.Reporting.Drawing.Unit.Mm(LarguraCelula.Value * a), Telerik.Reporting.Drawing.Unit.Mm(Altura * NLinha))
             BarCodeItem.Module = Telerik.Reporting.Drawing.Unit.Point(1.0R)
             BarCodeItem.Name = BarID

@@ -9,16 +9,17 @@ Public Class MapaTestesTests
         Dim R As New MapaTestes(D)
         Dim Barras = Itens(R).OfType(Of Barcode).ToList
 
-        Assert.Equal(180.0, EmMm(R.Width))
-        Assert.Equal(180.0, EmMm(CType(CType(R.Items(0), DetailSection).Items(0), Panel).Width))
+        ' A4 landscape: 297 mm less the side margins.
+        Assert.Equal(267.0, EmMm(R.Width))
+        Assert.Equal(267.0, EmMm(CType(CType(R.Items(0), DetailSection).Items(0), Panel).Width))
         Assert.IsType(Of Barcodes.QRCodeEncoder)(Barras(0).Encoder)
         Assert.IsType(Of Barcodes.Code128Encoder)(Barras(1).Encoder)
 
         Dim Ean = Barras.Where(Function(b) TypeOf b.Encoder Is Barcodes.EAN13Encoder).ToList
         Assert.Equal({"000000000001", "000000000022", "000000000333"}, Ean.Select(Function(b) b.Value))
-        Assert.Equal({0.0, 90.0, 0.0}, Ean.Select(Function(b) EmMm(b.Location.X)))
+        Assert.Equal({0.0, 133.5, 0.0}, Ean.Select(Function(b) EmMm(b.Location.X)))
         Assert.Equal({0.0, 0.0, 30.0}, Ean.Select(Function(b) EmMm(b.Location.Y)))
-        Assert.Equal({90.0, 30.0}, {EmMm(Ean(0).Width), EmMm(Ean(0).Height)})
+        Assert.Equal({133.5, 30.0}, {EmMm(Ean(0).Width), EmMm(Ean(0).Height)})
     End Sub
 
 End Class
