@@ -174,10 +174,10 @@ Public Class MapaEtiquetas
 
         Dim nCodigos As Integer = LstCodigos.Count
 
-        Dim WidthLabel As Unit = Mm(0)
+        Dim WidthLabel As Unit = Panel1.Width
 
         ' Panel1.Width was set in mm, so WidthLabel.Value is in mm. For example, 190 mm over 4
-        ' columns gives 47.5 mm. With no columns, labels have zero width.
+        ' columns gives 47.5 mm. With no columns, each label takes the whole width.
         If MaxColunas > 0 Then
             WidthLabel = Panel1.Width / MaxColunas
         End If
@@ -279,7 +279,7 @@ Public Class MapaEtiquetas
 
         Dim nCodigos As Integer = LstBens.Count
 
-        Dim WidthLabel As Unit = Mm(0)
+        Dim WidthLabel As Unit = Panel1.Width
 
         If MaxColunas > 0 Then
             WidthLabel = Panel1.Width / MaxColunas

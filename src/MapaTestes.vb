@@ -94,7 +94,7 @@ Public Class MapaTestes
     Private Sub CriaColunas(ByVal LstCodigos As List(Of String), ByVal Altura As Double, ByVal MaxColunas As Integer, ByVal NLinha As Integer)
         Dim eanEncoder As New Telerik.Reporting.Barcodes.EAN13Encoder
         Dim NumCodigos = LstCodigos.Count
-        Dim LarguraCelula As Telerik.Reporting.Drawing.Unit = Telerik.Reporting.Drawing.Unit.Mm(0)
+        Dim LarguraCelula As Telerik.Reporting.Drawing.Unit = Me.Panel1.Width
 
         If MaxColunas > 0 Then
             LarguraCelula = Me.Panel1.Width / MaxColunas

@@ -98,6 +98,9 @@ Public Class MapaEtiquetasTests
         Dim Barras = Itens(New MapaEtiquetas(D)).OfType(Of Barcode)
         Assert.Equal({0.0, 38.0, 76.0}, Barras.Select(Function(b) EmMm(b.Location.Y)))
         Assert.All(Barras, Sub(b) Assert.Equal(0.0, EmMm(b.Location.X)))
+        ' With no columns, each label takes the whole 190 mm width.
+        Assert.All(Barras, Sub(b) Assert.Equal(190.0, EmMm(b.Width)))
+        Assert.Equal(190.0, EmMm(Itens(New MapaEtiquetas(DadosDe(1, 0))).OfType(Of TextBox).Single.Width))
     End Sub
 
     <Fact>

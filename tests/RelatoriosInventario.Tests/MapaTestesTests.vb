@@ -20,6 +20,12 @@ Public Class MapaTestesTests
         Assert.Equal({0.0, 133.5, 0.0}, Ean.Select(Function(b) EmMm(b.Location.X)))
         Assert.Equal({0.0, 0.0, 30.0}, Ean.Select(Function(b) EmMm(b.Location.Y)))
         Assert.Equal({133.5, 30.0}, {EmMm(Ean(0).Width), EmMm(Ean(0).Height)})
+
+        ' With no columns, each code has a row of its own across the whole width.
+        D.NumColunas = 0
+        Ean = Itens(New MapaTestes(D)).OfType(Of Barcode).Where(Function(b) TypeOf b.Encoder Is Barcodes.EAN13Encoder).ToList
+        Assert.Equal({0.0, 30.0, 60.0}, Ean.Select(Function(b) EmMm(b.Location.Y)))
+        Assert.All(Ean, Sub(b) Assert.Equal(267.0, EmMm(b.Width)))
     End Sub
 
 End Class
