@@ -229,9 +229,10 @@ Public Class MapaEtiquetas
     Function MeasureString(text As String, F As Telerik.Reporting.Drawing.Font, graphics As System.Drawing.Graphics) As System.Drawing.SizeF
         ' The font size value is taken as pixels, so with a size set in mm the measured width is
         ' on the same numeric scale as the mm width passed as Max.
-        Dim Font1 As New System.Drawing.Font(F.Name, F.Size.Value, System.Drawing.GraphicsUnit.Pixel)
+        Using Font1 As New System.Drawing.Font(F.Name, F.Size.Value, System.Drawing.GraphicsUnit.Pixel)
 
-        Return graphics.MeasureString(text, Font1)
+            Return graphics.MeasureString(text, Font1)
+        End Using
 
     End Function
 
@@ -407,6 +408,8 @@ Public Class MapaEtiquetas
 
         Next
 
+        g.Dispose()
+        bp.Dispose()
 
     End Sub
     Private Sub CriaLinhas(LstCodigos As List(Of String), Altura As Double, MaxColunas As Integer, D As Dados)
