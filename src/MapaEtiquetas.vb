@@ -96,8 +96,8 @@ Public Class MapaEtiquetas
         If D.ImprimirCodigosDistintos Then
             CriaLinhas(D.LstDados, D.AlturaBarra_mm, D.NumColunas, D)
         Else
-            Dim af As List(Of String) = D.LstDados.Select(Function(x) x.Codigo).Distinct.ToList
-            CriaLinhas(af, D.AlturaBarra_mm, D.NumColunas, D)
+            Dim CodigosDistintos As List(Of String) = D.LstDados.Select(Function(x) x.Codigo).Distinct.ToList
+            CriaLinhas(CodigosDistintos, D.AlturaBarra_mm, D.NumColunas, D)
         End If
 
 
@@ -111,10 +111,10 @@ Public Class MapaEtiquetas
         ' bottom margin, so rows fill the page exactly. For example, with margins of 10 and 10 and
         ' 38 mm bars, 277 mm fits 7 rows (266 mm), and the bottom margin grows by 11 to 21 mm.
         Dim AreaUtilA4_em_mm = 297 - (D.MargemInf_mm + D.MargemSup_mm)
-        Dim r = AreaUtilA4_em_mm / D.AlturaBarra_mm
-        ' AlturaBarra_mm must be positive. With zero, r is infinite and CInt throws an
+        Dim LinhasNaPagina = AreaUtilA4_em_mm / D.AlturaBarra_mm
+        ' AlturaBarra_mm must be positive. With zero, LinhasNaPagina is infinite and CInt throws an
         ' OverflowException.
-        Dim LinhaCompleta = CInt(Math.Floor(r)) * D.AlturaBarra_mm
+        Dim LinhaCompleta = CInt(Math.Floor(LinhasNaPagina)) * D.AlturaBarra_mm
         Dim AreaSobrante = AreaUtilA4_em_mm - LinhaCompleta
         If Not D.RollPaper Then
             ' This changes D itself, so each call adds the leftover again. Roll paper keeps the
@@ -253,19 +253,19 @@ Public Class MapaEtiquetas
         ' line may run one character past Max. Nothing or empty text gives an empty list.
         For I = 0 To text.Length - 1
 
-            Dim word As System.Drawing.SizeF = MeasureString(Txt, F, graphics)
-            If word.Width <= Max Then
+            Dim TamanhoTxt As System.Drawing.SizeF = MeasureString(Txt, F, graphics)
+            If TamanhoTxt.Width <= Max Then
                 Txt &= text(I)
             End If
 
-            If word.Width >= Max Or I = (text.Length - 1) Then
+            If TamanhoTxt.Width >= Max Or I = (text.Length - 1) Then
                 RetTexto.Add(Txt)
-                If word.Width = Max Then
+                If TamanhoTxt.Width = Max Then
                     Txt = ""
                 Else
                     Txt = text(I)
                     ' Overflowing on the last character: that character starts a line of its own.
-                    If word.Width > Max And I = (text.Length - 1) Then RetTexto.Add(Txt)
+                    If TamanhoTxt.Width > Max And I = (text.Length - 1) Then RetTexto.Add(Txt)
                 End If
             End If
 
@@ -292,15 +292,14 @@ Public Class MapaEtiquetas
         Dim bp = New System.Drawing.Bitmap(1, 1)
         Dim g As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(bp)
 
+        Dim LarguraLogo As Unit = Mm(0)
         Dim AlturaLogo As Unit = Mm(0)
-        Dim WidthImagem As Unit = Mm(0)
 
         If Not D.Logotipo Is Nothing Then
-            ' AlturaLogo holds the picture width (label width less horizontal spacing).
-            ' WidthImagem holds the picture height from AlturaLogotipo. Both are passed to
-            ' CriaLogotipo in that order.
-            AlturaLogo = Mm(WidthLabel.Value - D.Espacamento_horizontal_mm)
-            WidthImagem = Mm(D.AlturaLogotipo)
+            ' The picture takes the label width less the horizontal spacing, and AlturaLogotipo as
+            ' its height.
+            LarguraLogo = Mm(WidthLabel.Value - D.Espacamento_horizontal_mm)
+            AlturaLogo = Mm(D.AlturaLogotipo)
         End If
 
         Dim Espacamento_hor_mm As Unit = Mm(D.Espacamento_horizontal_mm)
@@ -334,9 +333,9 @@ Public Class MapaEtiquetas
             ' Bottom padding reserves room below the bars for the text and then the logo. For
             ' example, 2 mm vertical spacing (1 mm per side) with a 14 mm logo gives 12 + 1 + 14 =
             ' 27 mm. Without a location, only 6 mm are kept for text.
-            TxBarCode.Style.Padding.Bottom = Mm(12 + EspacamentoVert) + WidthImagem
+            TxBarCode.Style.Padding.Bottom = Mm(12 + EspacamentoVert) + AlturaLogo
             If String.IsNullOrEmpty(Bem.Localizacao) Then
-                TxBarCode.Style.Padding.Bottom = Mm(6 + EspacamentoVert) + WidthImagem
+                TxBarCode.Style.Padding.Bottom = Mm(6 + EspacamentoVert) + AlturaLogo
             End If
 
             TxBarCode.Style.Padding.Top = Mm(0 + EspacamentoVert)
@@ -347,13 +346,13 @@ Public Class MapaEtiquetas
 
             ' The text box takes the padding height minus the logo and sits at the top of that
             ' strip, directly under the bars.
-            Dim TextoSize As New SizeU(TxBarCode.Size.Width, TxBarCode.Style.Padding.Bottom - WidthImagem) ''altura do padding
-            Dim BotomTexto As Unit = TxBarCode.Bottom - TxBarCode.Style.Padding.Bottom
-            Dim Point1 As New PointU(TxBarCode.Location.X, BotomTexto)
+            Dim TextoSize As New SizeU(TxBarCode.Size.Width, TxBarCode.Style.Padding.Bottom - AlturaLogo) ''altura do padding
+            Dim TopoTexto As Unit = TxBarCode.Bottom - TxBarCode.Style.Padding.Bottom
+            Dim LocalTexto As New PointU(TxBarCode.Location.X, TopoTexto)
 
             ' Zero or negative sizes fall back to the 5.67 pt default.
             Dim TamanhoTexto_pt As Double = If(D.TamanhoTexto_pt <= 0, 5.67, D.TamanhoTexto_pt)
-            Dim TxDesignacao As TextBox = CreateTextBox("TxtDesignacao" & I & "_" & NLinha, "", HorizontalAlign.Center, VerticalAlign.Top, Point1, TextoSize, TamanhoTexto_pt, 0, 0)
+            Dim TxDesignacao As TextBox = CreateTextBox("TxtDesignacao" & I & "_" & NLinha, "", HorizontalAlign.Center, VerticalAlign.Top, LocalTexto, TextoSize, TamanhoTexto_pt, 0, 0)
 
             Dim LstLocalizacao As List(Of String) = SeparaStrings(Bem.Localizacao, TxDesignacao.Style.Font, g, TxDesignacao.Width.Value - 6)
 
@@ -399,7 +398,7 @@ Public Class MapaEtiquetas
             If Not D.Logotipo Is Nothing Then
                 ''Foi necessário colocar aqui a conversão para inteiro porque a reportview colocava a propriedade sizing a zoom
                 'Contudo quando se passa para inches dá erro
-                Dim img = CriaLogotipo(AlturaLogo.Value, WidthImagem.Value)
+                Dim img = CriaLogotipo(LarguraLogo.Value, AlturaLogo.Value)
                 ' The logo goes straight under the text box, inside the barcode's bottom padding.
                 img.Location = New PointU(TxBarCode.Location.X, TxDesignacao.Location.Y + TxDesignacao.Height)
                 Panel1.Items.Add(img)
@@ -510,8 +509,8 @@ Public Class MapaEtiquetas
         TextBox.Size = Size
         TextBox.TextWrap = False
         ' 1 pt is 1/72 inch, about 0.3528 mm, so the 5.67 pt default gives about 2.0 mm.
-        Dim tamato_mm As Double = Math.Round(0.3527777778 * TamanhoTexto_pt, 10, MidpointRounding.AwayFromZero)
-        TextBox.Style.Font.Size = Mm(tamato_mm)
+        Dim Tamanho_mm As Double = Math.Round(0.3527777778 * TamanhoTexto_pt, 10, MidpointRounding.AwayFromZero)
+        TextBox.Style.Font.Size = Mm(Tamanho_mm)
         TextBox.Style.Padding.Left = Unit.Point(paddingLeft)
         TextBox.Style.Padding.Right = Unit.Point(paddingRight)
         TextBox.Style.TextAlign = HorizontalAlign
