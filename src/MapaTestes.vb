@@ -100,13 +100,12 @@ Public Class MapaTestes
             LarguraCelula = Me.Panel1.Width / MaxColunas
         End If
 
-        For a = 0 To NumCodigos - 1 Step 1
-            Dim BarID = "Barc" & a
+        For a = 0 To NumCodigos - 1
 
             Dim BarCodeLen = 12
             ' Pads to the 12 data digits of EAN-13, whose thirteenth digit is the check digit.
             ' Longer codes are not cut.
-            Dim BarCode = (LstCodigos(a).PadLeft(BarCodeLen, "0"c))
+            Dim BarCode = LstCodigos(a).PadLeft(BarCodeLen, "0"c)
 
             Dim BarCodeItem As New Telerik.Reporting.Barcode
             BarCodeItem.Angle = 0R
@@ -116,7 +115,7 @@ Public Class MapaTestes
             ' column 2 starts at 138.5 mm.
             BarCodeItem.Location = New Telerik.Reporting.Drawing.PointU(Telerik.Reporting.Drawing.Unit.Mm(LarguraCelula.Value * a), Telerik.Reporting.Drawing.Unit.Mm(Altura * NLinha))
             BarCodeItem.Module = Telerik.Reporting.Drawing.Unit.Point(1.0R)
-            BarCodeItem.Name = BarID
+            BarCodeItem.Name = "Barc" & a
             BarCodeItem.Stretch = False
             BarCodeItem.Style.TextAlign = Telerik.Reporting.Drawing.HorizontalAlign.Center
             BarCodeItem.Style.VerticalAlign = Telerik.Reporting.Drawing.VerticalAlign.Bottom
@@ -135,27 +134,27 @@ Public Class MapaTestes
     ''' </summary>
     Private Sub CriaLinhas(ByVal LstCodigos As List(Of String), ByVal Altura As Double, ByVal MaxColunas As Integer)
 
-        Dim T As Integer = 0
+        Dim Coluna As Integer = 0
         Dim NumLinha As Integer = 0
-        Dim TotalColunas As Integer = 0
+        Dim CodigosUsados As Integer = 0
         Dim tmpCodigos As New List(Of String)
 
-        Dim NumCodigos = LstCodigos.Count - TotalColunas
+        Dim NumCodigos = LstCodigos.Count - CodigosUsados
 
         For Each Codigo In LstCodigos
             tmpCodigos.Add(Codigo)
-            T = T + 1
-            TotalColunas += 1
+            Coluna = Coluna + 1
+            CodigosUsados += 1
             If NumCodigos > MaxColunas Then
                 NumCodigos = MaxColunas
             End If
-            If T >= NumCodigos Then
+            If Coluna >= NumCodigos Then
                 CriaColunas(tmpCodigos, Altura, MaxColunas, NumLinha)
-                T = 0
+                Coluna = 0
                 NumLinha = NumLinha + 1
                 tmpCodigos.Clear()
                 ' Codes still left after this row, capped to MaxColunas on the next pass.
-                NumCodigos = LstCodigos.Count - TotalColunas
+                NumCodigos = LstCodigos.Count - CodigosUsados
             End If
         Next
 
