@@ -4,14 +4,10 @@ Namespace POCE39
 ''' constructor.
 ''' </summary>
 Public Class Formula
-    Inherits System.Object
 
     Sub New()
-        MyBase.New
-
-        ' Writing the auto-property's backing field gives every new instance NomeRelatorio =
-        ' "POCE39"; callers can still overwrite it through the property.
-        Me._NomeRelatorio = "POCE39"
+        ' Every new instance has NomeRelatorio = "POCE39"; callers can still overwrite it.
+        NomeRelatorio = "POCE39"
     End Sub
 
     Public Property Data As String

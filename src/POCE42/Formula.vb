@@ -29,10 +29,6 @@ Namespace POCE42
         ''' One row of the item list; every field is free text.
         ''' </summary>
         Public Class Dados
-            Public Sub New()
-
-            End Sub
-
             Public Property NumInventario As String
             Public Property Designacao As String
             Public Property Marca As String
